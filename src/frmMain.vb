@@ -189,6 +189,7 @@ Public Class frmMain
         '
         If CheckBool = False Then
             MsgBox("NA_Flashware_DPL2_1_83_1_21-2460035052L.hex file to download to E8 ECU not found in same directory as this application.")
+            gReflashStatus = FAIL
             Me.Close()
         Else
             '

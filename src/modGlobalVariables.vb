@@ -13,6 +13,8 @@ Module modGlobalVariables
     Public gReflashStatus As Integer 'Used when reflashing engine module.
     'if 0 -- message that there was an error is displayed and reflash is cancelled.
     'if 1 -- reflash completed successfully.
+    Public Const PASS As Integer = 1
+    Public Const FAIL As Integer = 0
 
     'Interface Modes for QuickConnect
     Public gintConnectMode As Integer
