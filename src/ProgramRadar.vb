@@ -55,6 +55,7 @@ Public Class ProgramRadar
 
         intResult = RequestDownload(Len(strHexRecord), strHexRecord, gMemSize(0))
         intFlashStatus = intResult
+        e.Result = intResult
 
         ' bProgComp is set on both paths, so the polling loop in Load always ends.
         If intFlashStatus < 0 Then
