@@ -3,7 +3,7 @@
 # sample flash file under "E8 File" and a fresh copy of the ECU folder.
 set -e
 root=$(cd "$(dirname "$0")" && pwd)
-dotnet build "$root/src/E8ParameterProgrammingTool.vbproj" -nologo -v q
+dotnet build "$root/src/E8ParameterProgrammingTool.vbproj" -nologo -clp:ErrorsOnly
 sh "$root/stubs/choose-adapter.sh" "Stand-in adapter"
 cd "$root/src/bin/Debug/net48"
 mkdir -p "E8 File"
