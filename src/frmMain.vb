@@ -60,6 +60,7 @@ Public Class frmMain
                     gReflashStatus = FAIL
                     lblStatus.Text = "Unable to gain security access to ECU." & Chr(13) & Chr(13) & _
                                      "Please power down, close this program, and start again."
+                    Exit Function
                     '
                 End If
                 '

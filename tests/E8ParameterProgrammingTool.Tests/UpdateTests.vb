@@ -133,6 +133,18 @@ Public Class UpdateTests
         Assert.False(File.Exists(Path.Combine(runFolder, "ECU", "F1FD")))
     End Sub
     <Fact>
+    Public Sub RefusedSecurityAccessStopsTheUpdateBeforeTheDownload()
+        WriteFlashFile(":0400000001020304F2", ":00000001FF")
+        WriteSoftwareVersion()
+        Directory.CreateDirectory(Path.Combine(runFolder, "ECU", "F1FD"))
+
+        ShowMainForm()
+
+        AssertRecorded("fail", 0)
+        Assert.False(File.Exists(Path.Combine(runFolder, "ECU", "flash.bin")))
+    End Sub
+
+    <Fact>
     Public Sub RefusedDownloadIsReportedAndRecordedAsFail()
         WriteFlashFile(":0400000001020304F2", ":00000001FF")
         WriteSoftwareVersion()
