@@ -17,7 +17,7 @@ Public Class ProgramRadar
         BackgroundWorker1.RunWorkerAsync()
 
         ' Load runs on the UI thread, so it polls every 100 ms and pumps messages with DoEvents
-        ' until the worker sets bProgComp.
+        ' until the worker sets bProgComp or a status reading fails.
         While bProgComp = False
             Thread.Sleep(100)
             Dim intNumBytesDownloaded As Integer = -1
@@ -33,10 +33,11 @@ Public Class ProgramRadar
             Me.Refresh()
             frmMain.Refresh()
             ' A negative status reading counts as a communication failure and marks the reflash as
-            ' failed.
+            ' failed; it is reported once and polling stops.
             If intNumBytesDownloaded < 0 Or intPercent < 0 Then
                 gReflashStatus = 0
                 MsgBox("Communication Error")
+                Exit While
             End If
         End While
 

@@ -3,7 +3,9 @@
  * program calls, in the forms that src/DLLFunctions.vb declares. A negative return is a refusal.
  * The ECU keeps each data identifier as a file named by its four hex digits (F100, F1FD) in the
  * folder ECU of the current directory, and a download's flash image in ECU/flash.bin. The key
- * for security access comes from this stand-in's own algorithm. */
+ * for security access comes from this stand-in's own algorithm. A Disconnect while a download
+ * runs plays a lost bus: GetStatus turns negative and the download fails after its response
+ * time-out. */
 #include <stdint.h>
 #include <stdio.h>
 #include <stdlib.h>
@@ -14,6 +16,7 @@
 #define SESSION_DEFAULT 1
 #define TRANSFER_EXIT_POSITIVE 0x77
 #define BLOCK_SIZE 64
+#define RESPONSE_TIMEOUT_US 1250000
 
 typedef struct {
     uint32_t address;
@@ -115,7 +118,8 @@ int Connect(int nLen, const char *sVendorName, int nSpeed, int nMode)
 int Disconnect(void)
 {
     if (!connected) return -1;
-    connected = unlocked = seed_valid = 0;
+    __atomic_store_n(&connected, 0, __ATOMIC_SEQ_CST); /* RequestDownload may be running */
+    unlocked = seed_valid = 0;
     session = SESSION_DEFAULT;
     return 0;
 }
@@ -241,6 +245,11 @@ int RequestDownload(int nLen, const char *SentBytes, unsigned char *MemSize)
     for (i = 0; i < record_count; i++) {
         for (offset = 0; offset < records[i].length; offset += BLOCK_SIZE) {
             int block = records[i].length - offset < BLOCK_SIZE ? records[i].length - offset : BLOCK_SIZE;
+            if (!__atomic_load_n(&connected, __ATOMIC_SEQ_CST)) { /* lost: no answer comes */
+                usleep(RESPONSE_TIMEOUT_US);
+                free(image);
+                return -1;
+            }
             memcpy(image + records[i].address - lowest + offset, records[i].data + offset, block);
             usleep(20000);
             __atomic_add_fetch(&sent_bytes, block, __ATOMIC_SEQ_CST);
@@ -257,6 +266,7 @@ int GetStatus(int intMode)
 {
     int total = __atomic_load_n(&total_bytes, __ATOMIC_SEQ_CST);
     int sent = __atomic_load_n(&sent_bytes, __ATOMIC_SEQ_CST);
+    if (!__atomic_load_n(&connected, __ATOMIC_SEQ_CST)) return -1;
     if (intMode == 1) return total;
     if (intMode == 2) return sent;
     if (intMode == 3) return total ? (int)((long long)sent * 100 / total) : 0;

@@ -43,20 +43,33 @@ Public Class UpdateTests
         File.WriteAllText(Path.Combine(runFolder, "ECU", "F100"), "E8SW_TEST_VERSION1")
     End Sub
 
-    Private Function ShowMainForm() As frmMain
+    ' Four bytes of data at the given address, as one record of the flash file.
+    Private Shared Function DataRecord(address As Integer) As String
+        Dim bytes = {4, address \ 256, address Mod 256, 0, 1, 2, 3, 4}
+        Return ":" & String.Concat(bytes.Select(Function(b) b.ToString("X2"))) & ((256 - bytes.Sum() Mod 256) Mod 256).ToString("X2")
+    End Function
+
+    ' Shows the main form, closing each message box and running duringRun on each tick; it then
+    ' goes on pumping until at least messageBoxes message boxes have been closed.
+    Private Function ShowMainForm(Optional duringRun As Action = Nothing, Optional messageBoxes As Integer = 0) As frmMain
         Dim closer As New Timer With {.Interval = 100}
         AddHandler closer.Tick, Sub()
-                                    For Each open As Form In Application.OpenForms
-                                        If open.Modal Then
-                                            open.Close()
-                                            messageBoxesClosed += 1
-                                            Exit For
-                                        End If
-                                    Next
+                                    duringRun?.Invoke()
+                                    ' The last one opened, as one may open over another.
+                                    Dim box = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(open) open.Modal)
+                                    If box IsNot Nothing Then
+                                        box.Close()
+                                        messageBoxesClosed += 1
+                                    End If
                                 End Sub
         closer.Start()
         Dim form As frmMain = Global.E8ParameterProgrammingTool.My.MyProject.Forms.frmMain
         form.Show()
+        Dim deadline = Now.AddSeconds(10)
+        While messageBoxesClosed < messageBoxes AndAlso Now < deadline
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
         closer.Dispose()
         Return form
     End Function
@@ -132,6 +145,7 @@ Public Class UpdateTests
         AssertRecorded("fail", 0)
         Assert.False(File.Exists(Path.Combine(runFolder, "ECU", "F1FD")))
     End Sub
+
     <Fact>
     Public Sub RefusedSecurityAccessStopsTheUpdateBeforeTheDownload()
         WriteFlashFile(":0400000001020304F2", ":00000001FF")
@@ -154,6 +168,26 @@ Public Class UpdateTests
 
         ' "FAILED:  Unable to download the parameters.", then the two that close the program.
         Assert.Equal(3, messageBoxesClosed)
+        AssertRecorded("fail", 0)
+    End Sub
+
+    <Fact>
+    Public Sub ConnectionLostDuringTheDownloadIsReportedOnce()
+        WriteFlashFile(Enumerable.Range(0, 20).Select(Function(i) DataRecord(4 * i)).Concat({":00000001FF"}).ToArray())
+        WriteSoftwareVersion()
+        Dim lost As Boolean
+
+        ShowMainForm(Sub()
+                         If Not lost AndAlso Global.E8ParameterProgrammingTool.GetStatus(2) > 0 Then
+                             lost = True
+                             Global.E8ParameterProgrammingTool.Disconnect()
+                         End If
+                     End Sub, 4)
+
+        ' "Communication Error", the two that close the program and, once the adapter gives the
+        ' transfer up, "FAILED:  Unable to download the parameters."
+        Assert.True(lost)
+        Assert.Equal(4, messageBoxesClosed)
         AssertRecorded("fail", 0)
     End Sub
 End Class
