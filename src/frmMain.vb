@@ -127,7 +127,8 @@ Public Class frmMain
         ' Writing under HKEY_LOCAL_MACHINE needs administrator rights; without them this returns
         ' Nothing or throws before anything else runs.
         rkey = Registry.LocalMachine.OpenSubKey("SOFTWARE", True)
-        rkey.CreateSubKey("AppReg")
+        rkey.CreateSubKey("AppReg").Close()
+        rkey.Close()
         rkey = Registry.LocalMachine.OpenSubKey("Software\AppReg", True)
         ' These defaults stay in place if gReflashStatus ends as neither PASS nor FAIL, since
         ' neither branch below would then overwrite them.
@@ -256,7 +257,8 @@ Public Class frmMain
 
             gReflashStatus = FAIL
         Else
-            ' gSWVersion is appended to and never cleared, so each further call lengthens it.
+            ' gSWVersion is cleared first, so a further call holds only the version it reads.
+            gSWVersion = ""
             For i = 0 To 17
                 ' Each byte becomes one character; a zero byte is kept as a Chr(0) character.
                 gSWVersion = gSWVersion & Chr(abySwVersion2(i))
