@@ -116,7 +116,7 @@ Public Class frmMain
         '
     End Sub
     '
-    Private Sub frmOrder_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Set up APPREG variables
         Dim rkey As RegistryKey
         Dim RVersion64 As String
@@ -268,7 +268,7 @@ Public Class frmMain
 
     End Function
 
-    Private Sub btnConnect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnConnectToRadar.Click
+    Private Sub btnConnectToRadar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnConnectToRadar.Click
         Call ConnectToECU()
     End Sub
 
