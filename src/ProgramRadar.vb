@@ -35,13 +35,13 @@ Public Class ProgramRadar
             ' A negative status reading counts as a communication failure and marks the reflash as
             ' failed; it is reported once and polling stops.
             If intNumBytesDownloaded < 0 Or intPercent < 0 Then
-                gReflashStatus = 0
+                gReflashStatus = FAIL
                 MsgBox("Communication Error")
                 Exit While
             End If
         End While
 
-        If gReflashStatus = 0 Then
+        If gReflashStatus = FAIL Then
             frmMain.lblStatus.Text = "Error:  Unable to download parameters to the ECU."
             Application.DoEvents()
             Me.Refresh()
@@ -60,7 +60,7 @@ Public Class ProgramRadar
 
         ' bProgComp is set on both paths, so the polling loop in Load always ends.
         If intFlashStatus < 0 Then
-            gReflashStatus = 0
+            gReflashStatus = FAIL
             bProgComp = True
             Exit Sub
         End If
@@ -69,13 +69,13 @@ Public Class ProgramRadar
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
         If e.Result < 0 Then
-            gReflashStatus = 0
+            gReflashStatus = FAIL
             MsgBox("FAILED:  Unable to download the parameters.")
             Me.Close()
             Exit Sub
         End If
 
-        If gReflashStatus = 1 Then
+        If gReflashStatus = PASS Then
         End If
         Me.Close()
 

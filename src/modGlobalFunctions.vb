@@ -79,7 +79,7 @@ Err_CollItemExists:
         index = StartDiagSession(DST)
 
         If index < 0 Then
-            gReflashStatus = 0
+            gReflashStatus = FAIL
             MsgBox("Unable to start security access diagnostic session.")
             GoTo Err_GainSecurityAccess
         End If
@@ -104,7 +104,7 @@ Err_CollItemExists:
         System.Threading.Thread.Sleep(500)
 
         If index < 0 Then
-            gReflashStatus = 0
+            gReflashStatus = FAIL
             MsgBox("Unable to receive seed from ECU for security phase.")
             index = -8
             GoTo Err_GainSecurityAccess
@@ -113,7 +113,7 @@ Err_CollItemExists:
         index = -1
         index = CalcPassword4BytesDSample(PassIn, lPassword4Bytes, PassOut)
         If index <> 0 Then
-            gReflashStatus = 0
+            gReflashStatus = FAIL
             MsgBox("Unable to calculate password for gaining security access.")
             index = -9
             GoTo Err_GainSecurityAccess
@@ -127,7 +127,7 @@ Err_CollItemExists:
         index = functionSendKey4B(PassIn + 1, lNumbers)
 
         If index < 0 Then
-            gReflashStatus = 0
+            gReflashStatus = FAIL
             MsgBox("Unable to submit password for gaining security access.")
             index = -10
             GoTo Err_GainSecurityAccess
@@ -154,7 +154,7 @@ Err_CollItemExists:
         index = WriteDataByID(9, DataBytes(0), &HF1, &HFD)
 
         If index < 0 Then
-            gReflashStatus = 0
+            gReflashStatus = FAIL
             MsgBox("Unable to write fingerprint for gaining security access")
             index = -12
             GoTo Err_GainSecurityAccess
@@ -399,7 +399,7 @@ Err_GainSecurityAccess:
         index = ReadDataByID(28, pArray(0), &HF1, &HF0)
 
         If index < 0 Then
-            gReflashStatus = 0
+            gReflashStatus = FAIL
             MsgBox("Unable to read MIRABEX Production Data")
             WriteVersion = False
             Exit Function
@@ -443,7 +443,7 @@ Err_GainSecurityAccess:
         index = WriteDataByID(28, pArray(0), &HF1, &HF0)
 
         If index < 0 Then
-            gReflashStatus = 0
+            gReflashStatus = FAIL
             MsgBox("Unable to write MIRABEX Production Data, Error=" & index)
             WriteVersion = False
             Exit Function
@@ -452,7 +452,7 @@ Err_GainSecurityAccess:
         index = ReadDataByID(28, pArray2(0), &HF1, &HF0)
 
         If index < 0 Then
-            gReflashStatus = 0
+            gReflashStatus = FAIL
             MsgBox("Unable to read MIRABEX Production Data")
             WriteVersion = False
             Exit Function
@@ -480,7 +480,7 @@ Err_GainSecurityAccess:
         index = ReadDataByID(28, pArray(0), &HF1, &HF0)
 
         If index < 0 Then
-            gReflashStatus = 0
+            gReflashStatus = FAIL
             MsgBox("Unable to read MIRABEX Production Data")
             WriteWrongVersion = False
             Exit Function
@@ -525,7 +525,7 @@ Err_GainSecurityAccess:
         index = WriteDataByID(28, pArray(0), &HF1, &HF0)
 
         If index < 0 Then
-            gReflashStatus = 0
+            gReflashStatus = FAIL
             MsgBox("Unable to write MIRABEX Production Data, Error=" & index)
             WriteWrongVersion = False
             Exit Function
@@ -534,7 +534,7 @@ Err_GainSecurityAccess:
         index = ReadDataByID(28, pArray2(0), &HF1, &HF0)
 
         If index < 0 Then
-            gReflashStatus = 0
+            gReflashStatus = FAIL
             MsgBox("Unable to read MIRABEX Production Data")
             WriteWrongVersion = False
             Exit Function
