@@ -14,17 +14,8 @@ Public Class frmMain
 
     End Function
     Public Function StartActualFlashing() As Integer
-        Dim lIndex As Integer
-        Dim sTemp As String
-        Dim lSize As Integer
-        Dim datbuffer() As Byte
-        Dim trigbuff() As Byte
         '
-        Dim lFunc As Integer
-        Dim lFmt As Integer
         Dim lReply As Integer = -1
-        Dim blocks As Integer
-        Dim sDataString As String
         Dim sFileName As String
         '
         sFileName = gHexFileName
@@ -119,10 +110,6 @@ Public Class frmMain
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Set up APPREG variables
         Dim rkey As RegistryKey
-        Dim RVersion64 As String
-        Dim RVersion32 As String
-        Dim Iversion As Integer
-        Dim registryFixed As Boolean
 
         ' Writing under HKEY_LOCAL_MACHINE needs administrator rights; without them this returns
         ' Nothing or throws before anything else runs.
@@ -183,8 +170,6 @@ Public Class frmMain
         ' progress.
         btnStartProcess.Enabled = False
         '
-        Dim sTxt As String
-        '
         gsPath = CurDir()
         gHexFileName = gsPath + "\E8 File\" & "NA_Flashware_DPL2_1_83_1_21-2460035052L.hex"
         Dim CheckBool As Boolean = FileExists(gHexFileName)
@@ -215,7 +200,6 @@ Public Class frmMain
     Function ConnectToECU() As Boolean
         Dim lReply As Long
         Dim i As Integer
-        Dim szhv As String
         '
         Dim sVendor As String = Get_LastVendor()
         If sVendor = "" Then
@@ -242,11 +226,7 @@ Public Class frmMain
         '
         ' ====================================================================
         '
-        Dim lBuffer2(27) As Byte
-        Dim szValue2(27) As String
-        Dim gtcodBuffer2(16) As Byte
         Dim abySwVersion2(31) As Byte
-        Dim bvinBuffer2(31) As Byte
         '
         lReply = -1
         ' The 18 here matches the 18 bytes copied into gSWVersion below.

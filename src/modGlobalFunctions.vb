@@ -21,7 +21,6 @@ Module modGlobalFunctions
         Dim lowbyte As String
         Dim highbyte As String
         Dim fmibyte As String
-        Dim totbyte2and3 As String
         Dim strLowByte As String = ""
         Dim strHighByte As String = ""
         Dim lngSPN As Long
@@ -133,8 +132,6 @@ Err_CollItemExists:
             GoTo Err_GainSecurityAccess
         End If
 
-        Dim leng As Long = -1
-
         Dim DataBytes(8) As Byte  ' 9 bytes.
         Dim bYear As Byte
         Dim bMonth As Byte
@@ -226,8 +223,6 @@ Err_GainSecurityAccess:
             index = -10
             GoTo Err_GainSecurityAccess
         End If
-
-        Dim leng As Long = -1
 
         Dim DataBytes(9) As Byte  ' 10 bytes.
         Dim bYear As Byte
