@@ -26,7 +26,7 @@ Module DLLFunctions
     Public Declare Function EraseFlash Lib ".\J1939DIAG_UDS.dll" () As Integer
     Public Declare Function InitializeDownload Lib ".\J1939DIAG_UDS.dll" (ByVal nLen As Integer, ByVal SentBytes As String) As Integer
     ''' <summary>
-    ''' nLen carries the string length, as in RequestDownload(Len(strHexRecord), strHexRecord, ...).
+    ''' nLen carries the string length, as in RequestDownload(Len(gHexFileName), gHexFileName, ...).
     ''' </summary>
     Public Declare Function RequestDownload Lib ".\J1939DIAG_UDS.dll" (ByVal nLen As Integer, ByVal SentBytes As String, ByRef MemSize As Byte) As Integer
     Public Declare Function GetStatus Lib ".\J1939DIAG_UDS.dll" (ByVal intMode As Integer) As Integer

@@ -52,9 +52,8 @@ Public Class ProgramRadar
 
     Private Sub BackgroundWorker1_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         Dim intResult As Integer = -1
-        Dim strHexRecord As String = gHexFileName
 
-        intResult = RequestDownload(Len(strHexRecord), strHexRecord, gMemSize(0))
+        intResult = RequestDownload(Len(gHexFileName), gHexFileName, gMemSize(0))
         intFlashStatus = intResult
         e.Result = intResult
 

@@ -10,7 +10,7 @@ Public Class frmMain
         gMemSize(0) = 0
         gMemSize(1) = 1
         gMemSize(2) = 116
-        Dim intFlashResult As Integer = StartActualFlashing()
+        StartActualFlashing()
 
     End Function
     Public Function StartActualFlashing() As Integer
@@ -82,7 +82,7 @@ Public Class frmMain
     Private Sub btnStartStep2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnStartStep2.Click
         '
         lblStatus.Text = "Starting download of software application to radar."
-        Dim intProgReturn As Integer = StartReflashProcess()
+        StartReflashProcess()
         System.Threading.Thread.Sleep(500)
         '
         If gReflashStatus <> PASS Then
@@ -172,9 +172,8 @@ Public Class frmMain
         '
         gsPath = CurDir()
         gHexFileName = gsPath + "\E8 File\" & "NA_Flashware_DPL2_1_83_1_21-2460035052L.hex"
-        Dim CheckBool As Boolean = FileExists(gHexFileName)
         '
-        If CheckBool = False Then
+        If FileExists(gHexFileName) = False Then
             MsgBox("NA_Flashware_DPL2_1_83_1_21-2460035052L.hex file to download to E8 ECU not found in same directory as this application.")
             gReflashStatus = FAIL
             Me.Close()
@@ -214,7 +213,7 @@ Public Class frmMain
         gReflashStatus = PASS
         '
         lReply = -1
-        lReply = Connect(Len(gsAdapterVendorName), gsAdapterVendorName, CInt(glConnSpeed), CInt(gintConnectMode))
+        lReply = Connect(Len(gsAdapterVendorName), gsAdapterVendorName, CInt(glConnSpeed), gintConnectMode)
         '
         If lReply < 0 Then
             gReflashStatus = 2

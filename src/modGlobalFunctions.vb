@@ -285,15 +285,13 @@ Err_GainSecurityAccess:
 
         Dim abytNumbers(4) As Byte
 
-        abytNumbers(0) = CByte(nMode)
+        abytNumbers(0) = nMode
         abytNumbers(1) = CByte(lNumbers(1) And &HFF)
         abytNumbers(2) = CByte(lNumbers(2) And &HFF)
         abytNumbers(3) = CByte(lNumbers(3) And &HFF)
         abytNumbers(4) = CByte(lNumbers(4) And &HFF)
 
-        Dim lngRtnValue As Long = DLLFunctions.SendKey4B(5, abytNumbers(0))
-
-        functionSendKey4B = lngRtnValue
+        functionSendKey4B = DLLFunctions.SendKey4B(5, abytNumbers(0))
 
     End Function
 
@@ -409,10 +407,10 @@ Err_GainSecurityAccess:
         Dim I As Integer
 
         For I = 0 To 25
-            byteTemp = CInt(byteTemp + pArray(I))
+            byteTemp = byteTemp + pArray(I)
         Next
 
-        byteTemp = CInt(byteTemp + 1)
+        byteTemp = byteTemp + 1
 
         Dim strHex As String
 
@@ -491,10 +489,10 @@ Err_GainSecurityAccess:
         Dim I As Integer
 
         For I = 0 To 25
-            byteTemp = CInt(byteTemp + pArray(I))
+            byteTemp = byteTemp + pArray(I)
         Next
 
-        byteTemp = CInt(byteTemp + 1)
+        byteTemp = byteTemp + 1
 
         Dim strHex As String
 
