@@ -83,21 +83,21 @@ Err_CollItemExists:
             GoTo Err_GainSecurityAccess
         End If
 
-        Dim PassIn As Byte
-        Dim PassOut As UInteger
-        Dim lPassword4Bytes As UInteger
+        Dim bAccessMode As Byte
+        Dim lPassword As UInteger
+        Dim lSeed As UInteger
 
         If DST = nDiagSessionWABCOEOL Then
-            PassIn = 97
+            bAccessMode = nAccessModeWABCOEOL
         ElseIf DST = nDiagSessionMIRABEXProg Then
-            PassIn = 103
+            bAccessMode = 103
         Else
             index = -7   'indicates invalid Vehicle Address of the tool
             GoTo Err_GainSecurityAccess
         End If
 
         index = -1
-        index = RequestSecurityAccess4B(PassIn, lPassword4Bytes)
+        index = RequestSecurityAccess4B(bAccessMode, lSeed)
 
         'The 1939 master is not getting the data back from the slave.  This delay will fix the problem.
         System.Threading.Thread.Sleep(500)
@@ -110,7 +110,7 @@ Err_CollItemExists:
         End If
 
         index = -1
-        index = CalcPassword4BytesDSample(PassIn, lPassword4Bytes, PassOut)
+        index = CalcPassword4BytesDSample(bAccessMode, lSeed, lPassword)
         If index <> 0 Then
             gReflashStatus = FAIL
             MsgBox("Unable to calculate password for gaining security access.")
@@ -121,9 +121,9 @@ Err_CollItemExists:
         Dim lNumbers(4) As UInteger
 
         index = -1
-        index = ConvertPassword(lNumbers(0), PassOut)
+        index = ConvertPassword(lNumbers(0), lPassword)
 
-        index = functionSendKey4B(PassIn + 1, lNumbers)
+        index = functionSendKey4B(bAccessMode + 1, lNumbers)
 
         If index < 0 Then
             gReflashStatus = FAIL
@@ -177,25 +177,25 @@ Err_GainSecurityAccess:
             GoTo Err_GainSecurityAccess
         End If
 
-        Dim PassIn As Byte
-        Dim PassOut As Long
-        Dim lPassword4Bytes As Long
+        Dim bAccessMode As Byte
+        Dim lPassword As Long
+        Dim lSeed As Long
 
         Select Case DST
 
             Case 2
-                PassIn = 3
+                bAccessMode = 3
             Case 64
-                PassIn = 7
+                bAccessMode = 7
             Case 97
-                PassIn = 99
+                bAccessMode = 99
             Case Else
                 GoTo Err_GainSecurityAccess
 
         End Select
 
         index = -1
-        index = RequestSecurityAccess4B(PassIn, lPassword4Bytes)
+        index = RequestSecurityAccess4B(bAccessMode, lSeed)
 
         If index < 0 Then
             MsgBox("Unable to receive seed from ECU for security phase.")
@@ -204,7 +204,7 @@ Err_GainSecurityAccess:
         End If
 
         index = -1
-        index = CalcPassword4BytesPABS_E8(DST, lPassword4Bytes, PassOut)
+        index = CalcPassword4BytesPABS_E8(DST, lSeed, lPassword)
         If index <> 0 Then
             MsgBox("Unable to calculate password for gaining security access.")
             index = -9
@@ -214,9 +214,9 @@ Err_GainSecurityAccess:
         Dim lNumbers(4) As UInteger
 
         index = -1
-        index = ConvertPassword(lNumbers(0), PassOut)
+        index = ConvertPassword(lNumbers(0), lPassword)
 
-        index = functionSendKey4B(PassIn + 1, lNumbers)
+        index = functionSendKey4B(bAccessMode + 1, lNumbers)
 
         If index < 0 Then
             MsgBox("Unable to submit password for gaining security access.")
@@ -398,23 +398,23 @@ Err_GainSecurityAccess:
             Exit Function
         End If
 
-        Dim byteTemp As Short
+        Dim nChecksum As Short
 
-        byteTemp = 0
+        nChecksum = 0
 
         pArray(7) = 32 'Exec Version 9.02
 
         Dim I As Integer
 
         For I = 0 To 25
-            byteTemp = byteTemp + pArray(I)
+            nChecksum = nChecksum + pArray(I)
         Next
 
-        byteTemp = byteTemp + 1
+        nChecksum = nChecksum + 1
 
         Dim strHex As String
 
-        strHex = Hex$(byteTemp)
+        strHex = Hex$(nChecksum)
 
         If Len(strHex) = 1 Then
             strHex = "000" & strHex
@@ -479,9 +479,9 @@ Err_GainSecurityAccess:
             Exit Function
         End If
 
-        Dim byteTemp As Short
+        Dim nChecksum As Short
 
-        byteTemp = 0
+        nChecksum = 0
 
         ' Change the version breifly.
         pArray(7) = &H30 ' 06xxxx
@@ -489,14 +489,14 @@ Err_GainSecurityAccess:
         Dim I As Integer
 
         For I = 0 To 25
-            byteTemp = byteTemp + pArray(I)
+            nChecksum = nChecksum + pArray(I)
         Next
 
-        byteTemp = byteTemp + 1
+        nChecksum = nChecksum + 1
 
         Dim strHex As String
 
-        strHex = Hex$(byteTemp)
+        strHex = Hex$(nChecksum)
 
         If Len(strHex) = 1 Then
             strHex = "000" & strHex
