@@ -225,11 +225,11 @@ Public Class frmMain
         '
         ' ====================================================================
         '
-        Dim abySwVersion2(31) As Byte
+        Dim abySwVersion(31) As Byte
         '
         lReply = -1
         ' The 18 here matches the 18 bytes copied into gSWVersion below.
-        lReply = ReadDataByID(18, abySwVersion2(0), 241, 0)
+        lReply = ReadDataByID(18, abySwVersion(0), 241, 0)
 
         If lReply < 0 Then
             MsgBox("Unable to read ECU information (SW Version Name).")
@@ -240,7 +240,7 @@ Public Class frmMain
             gSWVersion = ""
             For i = 0 To 17
                 ' Each byte becomes one character; a zero byte is kept as a Chr(0) character.
-                gSWVersion = gSWVersion & Chr(abySwVersion2(i))
+                gSWVersion = gSWVersion & Chr(abySwVersion(i))
             Next
         End If
 
