@@ -129,7 +129,7 @@ Public Class frmMain
         gReflashStatus = PASS
         ' Adds the tool's version suffix to the designer title, giving "E8 Parameter Programming
         ' Tool 1.0".
-        Me.Text = Me.Text & " 1.0"
+        Me.Text = Me.Text & " " & sVersion
         ' Runs the whole connect-and-flash chain synchronously while the form loads, so the pass
         ' or fail written below reflects that finished run.
         btnStartProcess.PerformClick()
